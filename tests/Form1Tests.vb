@@ -92,21 +92,14 @@ Public Class Form1Tests
         Assert.Equal(Connected, EnabledButtons())
     End Sub
 
-    <Fact>
-    Public Sub LED1SwitchesOnAndOff()
+    <Theory>
+    <InlineData("cmdLED1", "LED1=1 LED2=0 Heater=0")>
+    <InlineData("cmdLED2", "LED1=0 LED2=1 Heater=0")>
+    Public Sub LEDSwitchesOnAndOff(ByVal button As String, ByVal switchedOn As String)
         Connect()
-        Click("cmdLED1")
-        Assert.Equal("LED1=1 LED2=0 Heater=0", Outputs())
-        Click("cmdLED1")
-        Assert.Equal("LED1=0 LED2=0 Heater=0", Outputs())
-    End Sub
-
-    <Fact>
-    Public Sub LED2SwitchesOnAndOff()
-        Connect()
-        Click("cmdLED2")
-        Assert.Equal("LED1=0 LED2=1 Heater=0", Outputs())
-        Click("cmdLED2")
+        Click(button)
+        Assert.Equal(switchedOn, Outputs())
+        Click(button)
         Assert.Equal("LED1=0 LED2=0 Heater=0", Outputs())
     End Sub
 
