@@ -122,6 +122,8 @@ ErrHandller:
 
 ErrHandller:
         MsgBox(Hex(Err.Number) & ":" & Err.Description)
+        ' Each failure is shown, and Disconnect goes on, so an unplugged sensor is still removed.
+        Resume Next
 
     End Sub
 
@@ -182,6 +184,9 @@ ErrHandller:
 
         Exit Sub
 ErrHandller:
+        ' Measuring stops before the box is shown, so a failing read is reported once.
+        Timer1.Enabled = False
+        cmdMeasure.Text = "Start"
         MsgBox(Hex(Err.Number) & ":" & Err.Description)
     End Sub
 

@@ -56,6 +56,22 @@ Public Class Form1Tests
         Return condition()
     End Function
 
+    ' Runs the action while a timer closes each message box that opens; returns how many it closed.
+    Private Function BoxesClosedDuring(ByVal action As Action) As Integer
+        Dim shown As Integer
+        Using closer As New Timer With {.Interval = 200, .Enabled = True}
+            AddHandler closer.Tick,
+                Sub()
+                    For Each box As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot m_form).ToList()
+                        shown += 1
+                        box.Close()
+                    Next
+                End Sub
+            action()
+        End Using
+        Return shown
+    End Function
+
     <Fact>
     Public Sub StartEnablesOnlyConnect()
         Assert.Equal("cmdConnect", EnabledButtons())
@@ -74,18 +90,7 @@ Public Class Form1Tests
     <Fact>
     Public Sub ConnectToAMissingSensorShowsTheErrorAndCanBeTriedAgain()
         m_form.Controls("txtNum").Text = "5"
-        Dim shown As Boolean
-        Using closer As New Timer With {.Interval = 200, .Enabled = True}
-            AddHandler closer.Tick,
-                Sub()
-                    For Each box As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot m_form).ToList()
-                        shown = True
-                        box.Close()
-                    Next
-                End Sub
-            Click("cmdConnect")
-        End Using
-        Assert.True(shown)
+        Assert.Equal(1, BoxesClosedDuring(Sub() Click("cmdConnect")))
         Assert.Equal("cmdConnect", EnabledButtons())
         WriteSensor(5, 0)
         Click("cmdConnect")
@@ -133,6 +138,16 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Public Sub MeasureStopsAndShowsOneErrorWhenTheSensorStopsAnswering()
+        Connect()
+        Click("cmdMeasure")
+        File.Delete(Path.Combine(m_folder, "USBRH0.txt"))
+        Assert.Equal(1, BoxesClosedDuring(Sub() WaitFor(Function() False, 2.5)))
+        Assert.False(Field("_Timer1").Enabled)
+        Assert.Equal("Start", m_form.Controls("cmdMeasure").Text)
+    End Sub
+
+    <Fact>
     Public Sub DisconnectSwitchesAllOffAndRemovesTheController()
         Dim ctrl As CaoController = Connect()
         Click("cmdLED1")
@@ -147,6 +162,15 @@ Public Class Form1Tests
         Assert.Throws(Of COMException)(Function() ctrl.Execute("SetHeater", 0))
         Click("cmdConnect")
         Assert.Equal(Connected, EnabledButtons())
+    End Sub
+
+    <Fact>
+    Public Sub DisconnectRemovesTheControllerOfAnUnpluggedSensor()
+        Dim ctrl As CaoController = Connect()
+        File.Delete(Path.Combine(m_folder, "USBRH0.txt"))
+        Assert.NotEqual(0, BoxesClosedDuring(Sub() Click("cmdDisconnect")))
+        Assert.Equal("cmdConnect", EnabledButtons())
+        Assert.Throws(Of COMException)(Function() ctrl.Execute("SetHeater", 0))
     End Sub
 
     <Fact>
