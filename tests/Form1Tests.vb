@@ -20,12 +20,16 @@ Public Class Form1Tests
         Directory.Delete(m_folder, True)
     End Sub
 
+    Private Function SensorFile(Optional ByVal num As Integer = 0) As String
+        Return Path.Combine(m_folder, "USBRH" & num & ".txt")
+    End Function
+
     Private Sub WriteSensor(ByVal num As Integer, ByVal outputs As Integer, Optional ByVal temp As Integer = 6500)
-        File.WriteAllLines(Path.Combine(m_folder, "USBRH" & num & ".txt"), {"Temp=" & temp, "Humid=1500", "LED1=" & outputs, "LED2=" & outputs, "Heater=" & outputs})
+        File.WriteAllLines(SensorFile(num), {"Temp=" & temp, "Humid=1500", "LED1=" & outputs, "LED2=" & outputs, "Heater=" & outputs})
     End Sub
 
     Private Function Outputs(Optional ByVal num As Integer = 0) As String
-        Return String.Join(" ", File.ReadAllLines(Path.Combine(m_folder, "USBRH" & num & ".txt")).Skip(2))
+        Return String.Join(" ", File.ReadAllLines(SensorFile(num)).Skip(2))
     End Function
 
     Private Sub Click(ByVal name As String)
@@ -141,7 +145,7 @@ Public Class Form1Tests
     Public Sub MeasureStopsAndShowsOneErrorWhenTheSensorStopsAnswering()
         Connect()
         Click("cmdMeasure")
-        File.Delete(Path.Combine(m_folder, "USBRH0.txt"))
+        File.Delete(SensorFile())
         Assert.Equal(1, BoxesClosedDuring(Sub() WaitFor(Function() False, 2.5)))
         Assert.False(Field("_Timer1").Enabled)
         Assert.Equal("Start", m_form.Controls("cmdMeasure").Text)
@@ -167,7 +171,7 @@ Public Class Form1Tests
     <Fact>
     Public Sub DisconnectRemovesTheControllerOfAnUnpluggedSensor()
         Dim ctrl As CaoController = Connect()
-        File.Delete(Path.Combine(m_folder, "USBRH0.txt"))
+        File.Delete(SensorFile())
         Assert.NotEqual(0, BoxesClosedDuring(Sub() Click("cmdDisconnect")))
         Assert.Equal("cmdConnect", EnabledButtons())
         Assert.Throws(Of COMException)(Function() ctrl.Execute("SetHeater", 0))
